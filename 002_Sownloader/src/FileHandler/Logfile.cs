@@ -64,6 +64,11 @@ namespace Sownloader.FileHandler {
 			File.AppendAllText(logfile_path, output);
 		}
 
+		/// <summary>
+		/// Writes an information entry: the form in which the Visual Basic code calls the log.
+		/// </summary>
+		public void TaskMessage(string message) { WriteLog(message, LOGLEVEL.INFORMATION); }
+
 		public enum LOGLEVEL { ERROR, INFORMATION, WARNING }
 	}
 }

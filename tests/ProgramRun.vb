@@ -1,0 +1,110 @@
+Imports System.IO
+Imports System.Threading
+
+''' <summary>
+''' Starts Sownloader.exe or Supdater.exe from the build folder as a user starts it: its Main runs in
+''' an AppDomain of its own, so Application.ProductVersion is the program's own, while
+''' Application.StartupPath stays this folder. A Driver inside that domain reads and clicks the
+''' program's open forms on their own thread.
+''' </summary>
+Public Class ProgramRun
+    Implements IDisposable
+
+    Private ReadOnly domain As AppDomain
+    Private ReadOnly mainThread As Thread
+    Private ReadOnly driver As Driver
+
+    Public Sub New(exe As String)
+        domain = AppDomain.CreateDomain(exe, Nothing, New AppDomainSetup With {.ApplicationBase = Application.StartupPath})
+        mainThread = New Thread(Sub() domain.ExecuteAssembly(Path.Combine(Application.StartupPath, exe)))
+        mainThread.Start()
+        driver = CType(domain.CreateInstanceAndUnwrap(GetType(Driver).Assembly.FullName, GetType(Driver).FullName), Driver)
+    End Sub
+
+    ''' <summary>Waits up to 20 seconds for the condition; False when it never came.</summary>
+    Public Shared Function WaitUntil(condition As Func(Of Boolean)) As Boolean
+        Dim stopwatch As Stopwatch = Stopwatch.StartNew()
+        While Not condition()
+            If stopwatch.Elapsed.TotalSeconds > 20 Then Return False
+            Thread.Sleep(100)
+        End While
+        Return True
+    End Function
+
+    Public ReadOnly Property Exited As Boolean
+        Get
+            Return Not mainThread.IsAlive
+        End Get
+    End Property
+
+    Public Function Visible(form As String) As Boolean
+        Return driver.Visible(form)
+    End Function
+
+    Public Function Text(form As String, control As String) As String
+        Return driver.Text(form, control)
+    End Function
+
+    Public Function Enabled(form As String, control As String) As Boolean
+        Return driver.Enabled(form, control)
+    End Function
+
+    Public Sub Click(form As String, control As String)
+        driver.Click(form, control)
+    End Sub
+
+    Public Sub Close(form As String)
+        driver.Close(form)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not Exited Then driver.ExitProgram()
+        mainThread.Join()
+        AppDomain.Unload(domain)
+    End Sub
+End Class
+
+''' <summary>
+''' Lives in the program's AppDomain; every call runs on the thread of the form it touches.
+''' </summary>
+Public Class Driver
+    Inherits MarshalByRefObject
+
+    Private Function OnForm(Of T)(form As String, action As Func(Of Form, T)) As T
+        For Each f As Form In Application.OpenForms
+            If f.Name = form Then Return CType(f.Invoke(action, f), T)
+        Next
+        Return Nothing
+    End Function
+
+    Private Sub OnForm(form As String, action As Action(Of Form))
+        OnForm(form, Function(f)
+                         action(f)
+                         Return True
+                     End Function)
+    End Sub
+
+    Public Function Visible(form As String) As Boolean
+        Return OnForm(form, Function(f) f.Visible)
+    End Function
+
+    Public Function Text(form As String, control As String) As String
+        Return OnForm(form, Function(f) f.Controls.Find(control, True)(0).Text)
+    End Function
+
+    Public Function Enabled(form As String, control As String) As Boolean
+        Return OnForm(form, Function(f) f.Controls.Find(control, True)(0).Enabled)
+    End Function
+
+    Public Sub Click(form As String, control As String)
+        OnForm(form, Sub(f) CType(f.Controls.Find(control, True)(0), Button).PerformClick())
+    End Sub
+
+    Public Sub Close(form As String)
+        OnForm(form, Sub(f) f.Close())
+    End Sub
+
+    Public Sub ExitProgram()
+        Application.Exit()
+    End Sub
+End Class

@@ -1,0 +1,111 @@
+Imports System.IO
+Imports System.IO.Compression
+Imports Supdater
+Imports Xunit
+
+''' <summary>
+''' Supdater's jobs through Supdater.exe as a user starts it, then the rules of INIDatei and
+''' ClassUnzip that both programs rest on. config.ini lies in a fresh folder for each test.
+''' </summary>
+Public Class SupdaterTests
+    Private ReadOnly ordner As String = Folders.NewConfigHome()
+    Private ReadOnly iniPfad As String = Path.Combine(ordner, "Sownloader", "config.ini")
+
+    Private Function StartSupdater(config As String) As ProgramRun
+        Directory.CreateDirectory(Path.GetDirectoryName(iniPfad))
+        If config IsNot Nothing Then File.WriteAllText(iniPfad, config)
+        Dim run As New ProgramRun("Supdater.exe")
+        Assert.True(ProgramRun.WaitUntil(Function() run.Visible("updateUI")))
+        Return run
+    End Function
+
+    <Fact>
+    Public Sub Start_ShowsOwnInstalledAndLatestVersionFromConfig()
+        Using run = StartSupdater("[Information]" & vbLf & "version=3.0.2" & vbLf & "latestVersion=3.0.3" & vbLf)
+            Assert.Equal("1.4.0", run.Text("updateUI", "lblVer"))
+            Assert.Equal("3.0.2", run.Text("updateUI", "lblInstalledVersion"))
+            Assert.Equal("3.0.3", run.Text("updateUI", "lblNewVersion"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Start_WithoutConfig_FallsBackToSownloaderExeThenUnknown()
+        Using run = StartSupdater(Nothing)
+            Assert.Equal("3.0.2", run.Text("updateUI", "lblInstalledVersion"))
+            Assert.Equal("Unknown", run.Text("updateUI", "lblNewVersion"))
+        End Using
+
+        Dim exe As String = Path.Combine(Application.StartupPath, "Sownloader.exe")
+        File.Move(exe, exe & ".bak")
+        Try
+            Using run = StartSupdater(Nothing)
+                Assert.Equal("Unknown", run.Text("updateUI", "lblInstalledVersion"))
+            End Using
+        Finally
+            File.Move(exe & ".bak", exe)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RemindMeLater_Exits()
+        Using run = StartSupdater(Nothing)
+            run.Click("updateUI", "btnLater")
+            Assert.True(ProgramRun.WaitUntil(Function() run.Exited))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SkipThisVersion_StoresLatestVersionAndExits()
+        Using run = StartSupdater("[Information]" & vbLf & "latestVersion=3.0.4" & vbLf)
+            run.Click("updateUI", "btnSkip")
+            Assert.True(ProgramRun.WaitUntil(Function() run.Exited))
+        End Using
+        Assert.Equal({"[Information]", "latestVersion=3.0.4", "skipVersion=3.0.4"}, File.ReadAllLines(iniPfad))
+    End Sub
+
+    <Fact>
+    Public Sub INIDatei_WertLesen_GivesTheDefaultForAMissingFileSectionOrKey()
+        Dim ini As New INIDatei With {.Pfad = iniPfad}
+        Assert.Equal("d", ini.WertLesen("A", "x", "d", 1024))
+        Directory.CreateDirectory(Path.GetDirectoryName(iniPfad))
+        File.WriteAllLines(iniPfad, {"[A]", "x = 1 ", "[B]", "y=2"})
+        Assert.Equal("1", ini.WertLesen("a", "X", "d", 1024))
+        Assert.Equal("d", ini.WertLesen("A", "y", "d", 1024))
+        Assert.Equal("d", ini.WertLesen("C", "x", "d", 1024))
+    End Sub
+
+    <Fact>
+    Public Sub INIDatei_WertSchreiben_CreatesReplacesAndKeepsOtherEntries()
+        Dim ini As New INIDatei With {.Pfad = iniPfad}
+        Directory.CreateDirectory(Path.GetDirectoryName(iniPfad))
+        ini.WertSchreiben("A", "x", "1")
+        ini.WertSchreiben("B", "y", "2")
+        ini.WertSchreiben("A", "z", Nothing)
+        ini.WertSchreiben("A", "x", "3")
+        Assert.Equal({"[A]", "x=3", "z=", "[B]", "y=2"}, File.ReadAllLines(iniPfad))
+        Assert.Equal("3", ini.WertLesen("A", "x", "", 1024))
+    End Sub
+
+    <Fact>
+    Public Sub ClassUnzip_OverwritesFilesAlreadyThereAndRaisesUnzipFinishd()
+        Dim zip As String = Path.Combine(ordner, "update.zip")
+        Dim ziel As String = Path.Combine(ordner, "install")
+        Directory.CreateDirectory(ziel)
+        File.WriteAllText(Path.Combine(ziel, "a.txt"), "old")
+        Using archiv As ZipArchive = ZipFile.Open(zip, ZipArchiveMode.Create)
+            Using writer As New StreamWriter(archiv.CreateEntry("a.txt").Open())
+                writer.Write("new")
+            End Using
+            Using writer As New StreamWriter(archiv.CreateEntry("sub/b.txt").Open())
+                writer.Write("b")
+            End Using
+        End Using
+        Dim finished As Boolean = False
+        Dim unzip As New ClassUnzip(zip, ziel)
+        AddHandler unzip.UnzipFinishd, Sub() finished = True
+        unzip.UnzipNow()
+        Assert.True(finished)
+        Assert.Equal("new", File.ReadAllText(Path.Combine(ziel, "a.txt")))
+        Assert.Equal("b", File.ReadAllText(Path.Combine(ziel, "sub", "b.txt")))
+    End Sub
+End Class
