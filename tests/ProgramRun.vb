@@ -37,8 +37,9 @@ Public Class ProgramRun
         End Get
     End Property
 
-    Public Function Visible(form As String) As Boolean
-        Return driver.Visible(form)
+    ''' <summary>Whether the form, or the named control on it, is visible.</summary>
+    Public Function Visible(form As String, Optional control As String = Nothing) As Boolean
+        Return driver.Visible(form, control)
     End Function
 
     Public Function Text(form As String, control As String) As String
@@ -84,8 +85,8 @@ Public Class Driver
                      End Function)
     End Sub
 
-    Public Function Visible(form As String) As Boolean
-        Return OnForm(form, Function(f) f.Visible)
+    Public Function Visible(form As String, control As String) As Boolean
+        Return OnForm(form, Function(f) If(control Is Nothing, f, f.Controls.Find(control, True)(0)).Visible)
     End Function
 
     Public Function Text(form As String, control As String) As String

@@ -7,15 +7,27 @@ Imports Xunit
 ''' and through Sownloader.exe as a user starts it; config.ini lies in a fresh folder for each test.
 ''' </summary>
 Public Class SownloaderTests
+    Implements IDisposable
+
     Private ReadOnly ordner As String = Folders.NewConfigHome()
     Private ReadOnly iniPfad As String = Path.Combine(ordner, "Sownloader", "config.ini")
     Private ReadOnly logPfad As String = Path.Combine(Application.StartupPath, "sownloader.log")
     Private ReadOnly covers As String = Path.Combine(Application.StartupPath, "covers")
     Private ReadOnly tempOrdner As String = Path.Combine(Path.GetTempPath(), "Sownloader")
+    Private ReadOnly supdaterExe As String = Path.Combine(Application.StartupPath, "Supdater.exe")
+    Private ReadOnly ini As New INIDatei
+
+    Public Sub New()
+        File.Delete(logPfad)
+    End Sub
+
+    ''' <summary>A Supdater that a test started and left open is ended with it.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SupdaterProcesses().ForEach(Sub(p) p.Kill())
+    End Sub
 
     <Fact>
     Public Sub FirstStart_CreatesFoldersWritesEveryDefaultAndLogsEachCreation()
-        File.Delete(logPfad)
         If Directory.Exists(covers) Then Directory.Delete(covers, True)
         If Directory.Exists(tempOrdner) Then Directory.Delete(tempOrdner, True)
 
@@ -48,7 +60,6 @@ Public Class SownloaderTests
 
         Call New INIManager().CheckINIValues()
 
-        Dim ini As New INIDatei
         Assert.Equal("320k", ini.WertLesen("Settings", "bitrate", "", 1024))
         Assert.Equal("http://smule.com", ini.WertLesen("Settings", "default_page", "", 1024))
         Assert.Equal("Manually", ini.WertLesen("ID3Tags", "Method", "", 1024))
@@ -67,4 +78,77 @@ Public Class SownloaderTests
             Assert.True(ProgramRun.WaitUntil(Function() run.Exited))
         End Using
     End Sub
+
+    ''' <summary>Starts Sownloader.exe and waits until its main window shows.</summary>
+    Private Shared Sub StartToMainWindow()
+        Using run As New ProgramRun("Sownloader.exe")
+            Assert.True(ProgramRun.WaitUntil(Function() run.Visible("Sownloader")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UpdateCheck_WritesBothVersionsAndLogsTheAnswer()
+        Using server As New UpdateServer("3.0.2")
+            StartToMainWindow()
+        End Using
+        Assert.Equal("3.0.2", ini.WertLesen("Information", "version", "", 1024))
+        Assert.Equal("3.0.2", ini.WertLesen("Information", "latestVersion", "", 1024))
+        Assert.Equal("1.0.0", ini.WertLesen("Information", "skipVersion", "", 1024))
+        Assert.Matches("\] Update version information was succussful:3\.0\.2 elapsed time \d\d:\d\d:\d\d\.\d+", File.ReadAllText(logPfad))
+        Assert.Empty(SupdaterProcesses())
+    End Sub
+
+    <Fact>
+    Public Sub UpdateCheck_AnswerThatIsNoVersion_LogsTheFailureThenShowsTheMainWindow()
+        Using server As New UpdateServer("abc")
+            StartToMainWindow()
+        End Using
+        Assert.Contains("] Update version information failed:abc", File.ReadAllText(logPfad))
+    End Sub
+
+    <Fact>
+    Public Sub UpdaterInstall_UnpacksAMissingOrOlderSupdaterAndLeavesTheCurrentOne()
+        Using server As New UpdateServer("3.0.2")
+            File.Delete(supdaterExe)
+            StartToMainWindow()
+            Assert.Equal("1.4.0", FileVersionInfo.GetVersionInfo(supdaterExe).ProductVersion)
+            Assert.Contains("] Extract Supdater.zip", File.ReadAllText(logPfad))
+
+            File.Delete(supdaterExe)
+            File.Copy(Path.Combine(Application.StartupPath, "Sownloader.FileHandler.dll"), supdaterExe)
+            StartToMainWindow()
+            Assert.Equal("1.4.0", FileVersionInfo.GetVersionInfo(supdaterExe).ProductVersion)
+            Assert.Contains("] Update Supdater", File.ReadAllText(logPfad))
+
+            Dim marke As New Date(2001, 1, 1)
+            File.SetLastWriteTimeUtc(supdaterExe, marke)
+            StartToMainWindow()
+            Assert.Equal(marke, File.GetLastWriteTimeUtc(supdaterExe))
+        End Using
+        Assert.False(File.Exists(Path.Combine(Application.StartupPath, "Supdater.zip")))
+    End Sub
+
+    <Fact>
+    Public Sub UpdatePrompt_StartsSupdaterForANewerVersionUnlessItWasSkipped()
+        Using server As New UpdateServer("3.0.3")
+            StartToMainWindow()
+            Dim gestartet As List(Of Process) = SupdaterProcesses()
+            Assert.NotEmpty(gestartet)
+            gestartet.ForEach(Sub(p) p.Kill())
+
+            ini.WertSchreiben("Information", "skipVersion", "3.0.3")
+            StartToMainWindow()
+            Assert.Empty(SupdaterProcesses())
+        End Using
+    End Sub
+
+    ''' <summary>The Supdater.exe processes started from the build folder, found by their command line.</summary>
+    Private Function SupdaterProcesses() As List(Of Process)
+        Dim found As New List(Of Process)
+        For Each proc As Process In Process.GetProcesses()
+            Dim cmdline As String = Path.Combine("/proc", proc.Id.ToString(), "cmdline")
+            If File.Exists(cmdline) AndAlso File.ReadAllText(cmdline).Contains(supdaterExe) Then found.Add(proc)
+        Next
+        Return found
+    End Function
 End Class

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.IO.Compression
 Imports Supdater
 Imports Xunit
 
@@ -15,7 +14,8 @@ Public Class SupdaterTests
         Directory.CreateDirectory(Path.GetDirectoryName(iniPfad))
         If config IsNot Nothing Then File.WriteAllText(iniPfad, config)
         Dim run As New ProgramRun("Supdater.exe")
-        Assert.True(ProgramRun.WaitUntil(Function() run.Visible("updateUI")))
+        ' updateUI_Load hides btnCancel: the window is shown and loaded.
+        Assert.True(ProgramRun.WaitUntil(Function() run.Visible("updateUI") AndAlso Not run.Visible("updateUI", "btnCancel")))
         Return run
     End Function
 
@@ -64,6 +64,50 @@ Public Class SupdaterTests
     End Sub
 
     <Fact>
+    Public Sub DownloadNow_UnpacksTheUpdateBesideSupdaterThenCloseExits()
+        Using server As New UpdateServer("3.0.3", ZipBytes("update.txt", "3.0.3"))
+            Using run = StartSupdater(Nothing)
+                run.Click("updateUI", "btnDownload")
+                Assert.True(ProgramRun.WaitUntil(Function() run.Text("updateUI", "lblProgress") = "Sownloader has been successfully updated."))
+                Assert.Equal("3.0.3", File.ReadAllText(Path.Combine(Application.StartupPath, "update.txt")))
+                Assert.Equal("Close", run.Text("updateUI", "btnCancel"))
+                run.Click("updateUI", "btnCancel")
+                Assert.True(ProgramRun.WaitUntil(Function() run.Exited))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CancelDuringADownload_ReportsItAndEnablesTheButtons()
+        Using server As New UpdateServer("3.0.3", {}, stall:=True)
+            Using run = StartSupdater(Nothing)
+                run.Click("updateUI", "btnDownload")
+                Assert.True(ProgramRun.WaitUntil(Function() run.Text("updateUI", "lblProgress") = "Downloading... (0%)"))
+                run.Click("updateUI", "btnCancel")
+                Assert.Equal("Update has been canceled.", run.Text("updateUI", "lblProgress"))
+                AssertButtonsEnabled(run)
+                Assert.Equal("Close", run.Text("updateUI", "btnCancel"))
+                Assert.True(ProgramRun.WaitUntil(Function() Not run.Visible("updateUI", "ProgressBarDownload")))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FailedDownload_ReportsItAndEnablesTheButtons()
+        Using run = StartSupdater(Nothing)
+            run.Click("updateUI", "btnDownload")
+            Assert.True(ProgramRun.WaitUntil(Function() run.Text("updateUI", "lblProgress") = "Download failed. Please try again."))
+            AssertButtonsEnabled(run)
+        End Using
+    End Sub
+
+    Private Shared Sub AssertButtonsEnabled(run As ProgramRun)
+        Assert.True(run.Enabled("updateUI", "btnLater"))
+        Assert.True(run.Enabled("updateUI", "btnDownload"))
+        Assert.True(run.Enabled("updateUI", "btnSkip"))
+    End Sub
+
+    <Fact>
     Public Sub INIDatei_WertLesen_GivesTheDefaultForAMissingFileSectionOrKey()
         Dim ini As New INIDatei With {.Pfad = iniPfad}
         Assert.Equal("d", ini.WertLesen("A", "x", "d", 1024))
@@ -92,14 +136,7 @@ Public Class SupdaterTests
         Dim ziel As String = Path.Combine(ordner, "install")
         Directory.CreateDirectory(ziel)
         File.WriteAllText(Path.Combine(ziel, "a.txt"), "old")
-        Using archiv As ZipArchive = ZipFile.Open(zip, ZipArchiveMode.Create)
-            Using writer As New StreamWriter(archiv.CreateEntry("a.txt").Open())
-                writer.Write("new")
-            End Using
-            Using writer As New StreamWriter(archiv.CreateEntry("sub/b.txt").Open())
-                writer.Write("b")
-            End Using
-        End Using
+        File.WriteAllBytes(zip, ZipBytes("a.txt", "new", "sub/b.txt", "b"))
         Dim finished As Boolean = False
         Dim unzip As New ClassUnzip(zip, ziel)
         AddHandler unzip.UnzipFinishd, Sub() finished = True

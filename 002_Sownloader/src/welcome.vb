@@ -117,7 +117,7 @@ Public Class welcome
             Dim skipVersion As New Version(MajorInsInteger1, MinorInsInteger1, BuildInsInteger1)
 
             If Version < latestVersion Then
-                If Version = skipVersion Then
+                If latestVersion = skipVersion Then
                     TimerLoad.Enabled = True
                 Else
                     Process.Start(IO.Path.Combine(Application.StartupPath, "Supdater.exe"))
