@@ -16,9 +16,16 @@ Public Class ProgramRun
 
     Public Sub New(exe As String)
         domain = AppDomain.CreateDomain(exe, Nothing, New AppDomainSetup With {.ApplicationBase = Application.StartupPath})
-        mainThread = New Thread(Sub() domain.ExecuteAssembly(Path.Combine(Application.StartupPath, exe)))
-        mainThread.Start()
         driver = CType(domain.CreateInstanceAndUnwrap(GetType(Driver).Assembly.FullName, GetType(Driver).FullName), Driver)
+        driver.Prepare()
+        mainThread = New Thread(Sub()
+                                    Try
+                                        domain.ExecuteAssembly(Path.Combine(Application.StartupPath, exe))
+                                    Catch ex As Exception
+                                        Failure = ex
+                                    End Try
+                                End Sub)
+        mainThread.Start()
     End Sub
 
     ''' <summary>Waits up to 20 seconds for the condition; False when it never came.</summary>
@@ -30,6 +37,9 @@ Public Class ProgramRun
         End While
         Return True
     End Function
+
+    ''' <summary>What the program's Main threw, if anything; Dispose fails the test with it.</summary>
+    Public Property Failure As Exception
 
     Public ReadOnly Property Exited As Boolean
         Get
@@ -62,18 +72,20 @@ Public Class ProgramRun
         If Not Exited Then driver.ExitProgram()
         mainThread.Join()
         AppDomain.Unload(domain)
+        If Failure IsNot Nothing Then Throw New Exception("The program failed", Failure)
     End Sub
 End Class
 
 ''' <summary>
-''' Lives in the program's AppDomain; every call runs on the thread of the form it touches.
+''' Lives in the program's AppDomain; every call runs on the thread of the form it touches, once
+''' that form has its window.
 ''' </summary>
 Public Class Driver
     Inherits MarshalByRefObject
 
     Private Function OnForm(Of T)(form As String, action As Func(Of Form, T)) As T
         For Each f As Form In Application.OpenForms
-            If f.Name = form Then Return CType(f.Invoke(action, f), T)
+            If f.Name = form AndAlso f.IsHandleCreated Then Return CType(f.Invoke(action, f), T)
         Next
         Return Nothing
     End Function
@@ -105,7 +117,16 @@ Public Class Driver
         OnForm(form, Sub(f) f.Close())
     End Sub
 
+    ''' <summary>
+    ''' Sets Windows Forms up in this domain before the program's Main runs. Started alongside the
+    ''' driver's first calls instead, Mono now and then failed to open the display at the first
+    ''' start in a process.
+    ''' </summary>
+    Public Sub Prepare()
+        Dim area As Rectangle = SystemInformation.WorkingArea
+    End Sub
+
     Public Sub ExitProgram()
-        Application.Exit()
+        If Application.OpenForms.Count > 0 Then OnForm(Application.OpenForms(0).Name, Sub(f) Application.Exit())
     End Sub
 End Class

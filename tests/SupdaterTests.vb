@@ -14,8 +14,8 @@ Public Class SupdaterTests
         Directory.CreateDirectory(Path.GetDirectoryName(iniPfad))
         If config IsNot Nothing Then File.WriteAllText(iniPfad, config)
         Dim run As New ProgramRun("Supdater.exe")
-        ' updateUI_Load hides btnCancel: the window is shown and loaded.
-        Assert.True(ProgramRun.WaitUntil(Function() run.Visible("updateUI") AndAlso Not run.Visible("updateUI", "btnCancel")))
+        ' updateUI_Load ends by replacing the designer's 5.0.3: the window is shown and loaded.
+        Assert.True(ProgramRun.WaitUntil(Function() run.Visible("updateUI") AndAlso run.Text("updateUI", "lblNewVersion") <> "5.0.3"))
         Return run
     End Function
 
