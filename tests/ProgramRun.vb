@@ -12,12 +12,13 @@ Public Class ProgramRun
 
     Private ReadOnly domain As AppDomain
     Private ReadOnly mainThread As Thread
-    Private ReadOnly driver As Driver
+    ''' <summary>The program's open forms, to read and click.</summary>
+    Public ReadOnly Forms As Driver
 
     Public Sub New(exe As String)
         domain = AppDomain.CreateDomain(exe, Nothing, New AppDomainSetup With {.ApplicationBase = Application.StartupPath})
-        driver = CType(domain.CreateInstanceAndUnwrap(GetType(Driver).Assembly.FullName, GetType(Driver).FullName), Driver)
-        driver.Prepare()
+        Forms = CType(domain.CreateInstanceAndUnwrap(GetType(Driver).Assembly.FullName, GetType(Driver).FullName), Driver)
+        Forms.Prepare()
         mainThread = New Thread(Sub()
                                     Try
                                         domain.ExecuteAssembly(Path.Combine(Application.StartupPath, exe))
@@ -47,29 +48,8 @@ Public Class ProgramRun
         End Get
     End Property
 
-    ''' <summary>Whether the form, or the named control on it, is visible.</summary>
-    Public Function Visible(form As String, Optional control As String = Nothing) As Boolean
-        Return driver.Visible(form, control)
-    End Function
-
-    Public Function Text(form As String, control As String) As String
-        Return driver.Text(form, control)
-    End Function
-
-    Public Function Enabled(form As String, control As String) As Boolean
-        Return driver.Enabled(form, control)
-    End Function
-
-    Public Sub Click(form As String, control As String)
-        driver.Click(form, control)
-    End Sub
-
-    Public Sub Close(form As String)
-        driver.Close(form)
-    End Sub
-
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Not Exited Then driver.ExitProgram()
+        If Not Exited Then Forms.ExitProgram()
         mainThread.Join()
         AppDomain.Unload(domain)
         If Failure IsNot Nothing Then Throw New Exception("The program failed", Failure)
@@ -97,7 +77,8 @@ Public Class Driver
                      End Function)
     End Sub
 
-    Public Function Visible(form As String, control As String) As Boolean
+    ''' <summary>Whether the form, or the named control on it, is visible.</summary>
+    Public Function Visible(form As String, Optional control As String = Nothing) As Boolean
         Return OnForm(form, Function(f) If(control Is Nothing, f, f.Controls.Find(control, True)(0)).Visible)
     End Function
 

@@ -69,12 +69,12 @@ Public Class SownloaderTests
     <Fact>
     Public Sub Start_WithoutUpdateServer_LogsTheFailureThenShowsTheMainWindow()
         Using run As New ProgramRun("Sownloader.exe")
-            Assert.True(ProgramRun.WaitUntil(Function() run.Visible("welcome")))
-            Assert.Equal("3.0.2", run.Text("welcome", "lblVersion"))
-            Assert.True(ProgramRun.WaitUntil(Function() run.Visible("Sownloader") AndAlso Not run.Visible("welcome")))
+            Assert.True(ProgramRun.WaitUntil(Function() run.Forms.Visible("welcome")))
+            Assert.Equal("3.0.2", run.Forms.Text("welcome", "lblVersion"))
+            Assert.True(ProgramRun.WaitUntil(Function() run.Forms.Visible("Sownloader") AndAlso Not run.Forms.Visible("welcome")))
             Assert.Contains("] Update version information failed:", File.ReadAllText(logPfad))
 
-            run.Close("Sownloader")
+            run.Forms.Close("Sownloader")
             Assert.True(ProgramRun.WaitUntil(Function() run.Exited))
         End Using
     End Sub
@@ -82,7 +82,7 @@ Public Class SownloaderTests
     ''' <summary>Starts Sownloader.exe and waits until its main window shows.</summary>
     Private Shared Sub StartToMainWindow()
         Using run As New ProgramRun("Sownloader.exe")
-            Assert.True(ProgramRun.WaitUntil(Function() run.Visible("Sownloader")))
+            Assert.True(ProgramRun.WaitUntil(Function() run.Forms.Visible("Sownloader")))
         End Using
     End Sub
 

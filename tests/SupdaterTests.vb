@@ -15,31 +15,31 @@ Public Class SupdaterTests
         If config IsNot Nothing Then File.WriteAllText(iniPfad, config)
         Dim run As New ProgramRun("Supdater.exe")
         ' updateUI_Load ends by replacing the designer's 5.0.3: the window is shown and loaded.
-        Assert.True(ProgramRun.WaitUntil(Function() run.Visible("updateUI") AndAlso run.Text("updateUI", "lblNewVersion") <> "5.0.3"))
+        Assert.True(ProgramRun.WaitUntil(Function() run.Forms.Visible("updateUI") AndAlso run.Forms.Text("updateUI", "lblNewVersion") <> "5.0.3"))
         Return run
     End Function
 
     <Fact>
     Public Sub Start_ShowsOwnInstalledAndLatestVersionFromConfig()
         Using run = StartSupdater("[Information]" & vbLf & "version=3.0.2" & vbLf & "latestVersion=3.0.3" & vbLf)
-            Assert.Equal("1.4.0", run.Text("updateUI", "lblVer"))
-            Assert.Equal("3.0.2", run.Text("updateUI", "lblInstalledVersion"))
-            Assert.Equal("3.0.3", run.Text("updateUI", "lblNewVersion"))
+            Assert.Equal("1.4.0", run.Forms.Text("updateUI", "lblVer"))
+            Assert.Equal("3.0.2", run.Forms.Text("updateUI", "lblInstalledVersion"))
+            Assert.Equal("3.0.3", run.Forms.Text("updateUI", "lblNewVersion"))
         End Using
     End Sub
 
     <Fact>
     Public Sub Start_WithoutConfig_FallsBackToSownloaderExeThenUnknown()
         Using run = StartSupdater(Nothing)
-            Assert.Equal("3.0.2", run.Text("updateUI", "lblInstalledVersion"))
-            Assert.Equal("Unknown", run.Text("updateUI", "lblNewVersion"))
+            Assert.Equal("3.0.2", run.Forms.Text("updateUI", "lblInstalledVersion"))
+            Assert.Equal("Unknown", run.Forms.Text("updateUI", "lblNewVersion"))
         End Using
 
         Dim exe As String = Path.Combine(Application.StartupPath, "Sownloader.exe")
         File.Move(exe, exe & ".bak")
         Try
             Using run = StartSupdater(Nothing)
-                Assert.Equal("Unknown", run.Text("updateUI", "lblInstalledVersion"))
+                Assert.Equal("Unknown", run.Forms.Text("updateUI", "lblInstalledVersion"))
             End Using
         Finally
             File.Move(exe & ".bak", exe)
@@ -49,7 +49,7 @@ Public Class SupdaterTests
     <Fact>
     Public Sub RemindMeLater_Exits()
         Using run = StartSupdater(Nothing)
-            run.Click("updateUI", "btnLater")
+            run.Forms.Click("updateUI", "btnLater")
             Assert.True(ProgramRun.WaitUntil(Function() run.Exited))
         End Using
     End Sub
@@ -57,7 +57,7 @@ Public Class SupdaterTests
     <Fact>
     Public Sub SkipThisVersion_StoresLatestVersionAndExits()
         Using run = StartSupdater("[Information]" & vbLf & "latestVersion=3.0.4" & vbLf)
-            run.Click("updateUI", "btnSkip")
+            run.Forms.Click("updateUI", "btnSkip")
             Assert.True(ProgramRun.WaitUntil(Function() run.Exited))
         End Using
         Assert.Equal({"[Information]", "latestVersion=3.0.4", "skipVersion=3.0.4"}, File.ReadAllLines(iniPfad))
@@ -67,11 +67,11 @@ Public Class SupdaterTests
     Public Sub DownloadNow_UnpacksTheUpdateBesideSupdaterThenCloseExits()
         Using server As New UpdateServer("3.0.3", ZipBytes("update.txt", "3.0.3"))
             Using run = StartSupdater(Nothing)
-                run.Click("updateUI", "btnDownload")
-                Assert.True(ProgramRun.WaitUntil(Function() run.Text("updateUI", "lblProgress") = "Sownloader has been successfully updated."))
+                run.Forms.Click("updateUI", "btnDownload")
+                Assert.True(ProgramRun.WaitUntil(Function() run.Forms.Text("updateUI", "lblProgress") = "Sownloader has been successfully updated."))
                 Assert.Equal("3.0.3", File.ReadAllText(Path.Combine(Application.StartupPath, "update.txt")))
-                Assert.Equal("Close", run.Text("updateUI", "btnCancel"))
-                run.Click("updateUI", "btnCancel")
+                Assert.Equal("Close", run.Forms.Text("updateUI", "btnCancel"))
+                run.Forms.Click("updateUI", "btnCancel")
                 Assert.True(ProgramRun.WaitUntil(Function() run.Exited))
             End Using
         End Using
@@ -81,13 +81,13 @@ Public Class SupdaterTests
     Public Sub CancelDuringADownload_ReportsItAndEnablesTheButtons()
         Using server As New UpdateServer("3.0.3", {}, stall:=True)
             Using run = StartSupdater(Nothing)
-                run.Click("updateUI", "btnDownload")
-                Assert.True(ProgramRun.WaitUntil(Function() run.Text("updateUI", "lblProgress") = "Downloading... (0%)"))
-                run.Click("updateUI", "btnCancel")
-                Assert.Equal("Update has been canceled.", run.Text("updateUI", "lblProgress"))
+                run.Forms.Click("updateUI", "btnDownload")
+                Assert.True(ProgramRun.WaitUntil(Function() run.Forms.Text("updateUI", "lblProgress") = "Downloading... (0%)"))
+                run.Forms.Click("updateUI", "btnCancel")
+                Assert.Equal("Update has been canceled.", run.Forms.Text("updateUI", "lblProgress"))
                 AssertButtonsEnabled(run)
-                Assert.Equal("Close", run.Text("updateUI", "btnCancel"))
-                Assert.True(ProgramRun.WaitUntil(Function() Not run.Visible("updateUI", "ProgressBarDownload")))
+                Assert.Equal("Close", run.Forms.Text("updateUI", "btnCancel"))
+                Assert.True(ProgramRun.WaitUntil(Function() Not run.Forms.Visible("updateUI", "ProgressBarDownload")))
             End Using
         End Using
     End Sub
@@ -95,16 +95,16 @@ Public Class SupdaterTests
     <Fact>
     Public Sub FailedDownload_ReportsItAndEnablesTheButtons()
         Using run = StartSupdater(Nothing)
-            run.Click("updateUI", "btnDownload")
-            Assert.True(ProgramRun.WaitUntil(Function() run.Text("updateUI", "lblProgress") = "Download failed. Please try again."))
+            run.Forms.Click("updateUI", "btnDownload")
+            Assert.True(ProgramRun.WaitUntil(Function() run.Forms.Text("updateUI", "lblProgress") = "Download failed. Please try again."))
             AssertButtonsEnabled(run)
         End Using
     End Sub
 
     Private Shared Sub AssertButtonsEnabled(run As ProgramRun)
-        Assert.True(run.Enabled("updateUI", "btnLater"))
-        Assert.True(run.Enabled("updateUI", "btnDownload"))
-        Assert.True(run.Enabled("updateUI", "btnSkip"))
+        Assert.True(run.Forms.Enabled("updateUI", "btnLater"))
+        Assert.True(run.Forms.Enabled("updateUI", "btnDownload"))
+        Assert.True(run.Forms.Enabled("updateUI", "btnSkip"))
     End Sub
 
     <Fact>
