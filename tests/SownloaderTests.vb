@@ -128,6 +128,27 @@ Public Class SownloaderTests
         Assert.False(File.Exists(Path.Combine(Application.StartupPath, "Supdater.zip")))
     End Sub
 
+    ''' <summary>A folder in the way of Supdater.zip makes writing it fail, as a read-only folder would for a user.</summary>
+    <Fact>
+    Public Sub UpdaterInstall_ThatCannotWriteItsZip_LogsTheErrorThenShowsTheMainWindow()
+        Dim zip As String = Path.Combine(Application.StartupPath, "Supdater.zip")
+        Dim gesichert As String = supdaterExe & ".bak"
+        File.Move(supdaterExe, gesichert)
+        Directory.CreateDirectory(zip)
+        Try
+            Using server As New UpdateServer("3.0.2")
+                StartToMainWindow()
+                File.Copy(Path.Combine(Application.StartupPath, "Sownloader.FileHandler.dll"), supdaterExe)
+                StartToMainWindow()
+            End Using
+        Finally
+            Directory.Delete(zip)
+            File.Delete(supdaterExe)
+            File.Move(gesichert, supdaterExe)
+        End Try
+        Assert.Equal(2, Text.RegularExpressions.Regex.Matches(File.ReadAllText(logPfad), "\] Error while extracting Supdater\.exe:").Count)
+    End Sub
+
     <Fact>
     Public Sub UpdatePrompt_StartsSupdaterForANewerVersionUnlessItWasSkipped()
         Using server As New UpdateServer("3.0.3")

@@ -66,8 +66,8 @@ Public Class welcome
 
             If IO.File.Exists(IO.Path.Combine(Application.StartupPath, "Supdater.exe")) = False Then
                 Dim Supdater As Object = My.Resources.Supdater
-                IO.File.WriteAllBytes(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), Supdater)
                 Try
+                    IO.File.WriteAllBytes(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), Supdater)
                     lblStatus.Text = "Extracting updater..."
                     Dim CU As New ClassUnzip(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), Application.StartupPath)
                     AddHandler CU.UnzipFinishd, AddressOf Unziped
@@ -86,11 +86,16 @@ Public Class welcome
                 If Update_Version < SupdaterLatestVersion Then
                     lblStatus.Text = "Updating Supdater.exe..."
                     Dim Supdater As Object = My.Resources.Supdater
-                    IO.File.WriteAllBytes(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), Supdater)
-                    Dim CU As New ClassUnzip(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), Application.StartupPath)
-                    AddHandler CU.UnzipFinishd, AddressOf Unziped
-                    CU.UnzipNow()
-                    logfile.TaskMessage(creationMessage2)
+                    Try
+                        IO.File.WriteAllBytes(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), Supdater)
+                        Dim CU As New ClassUnzip(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), Application.StartupPath)
+                        AddHandler CU.UnzipFinishd, AddressOf Unziped
+                        CU.UnzipNow()
+                        logfile.TaskMessage(creationMessage2)
+                    Catch ex As Exception
+                        logfile.TaskMessage(SupdaterMessage1 + vbNewLine + ex.ToString)
+                        TimerLoad.Enabled = True
+                    End Try
                 End If
             End If
             lblStatus.Text = "Loading..."
