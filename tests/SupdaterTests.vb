@@ -93,11 +93,17 @@ Public Class SupdaterTests
     End Sub
 
     <Fact>
-    Public Sub FailedDownload_ReportsItAndEnablesTheButtons()
+    Public Sub FailedDownloadOrUnpack_ReportsItAndEnablesTheButtons()
         Using run = StartSupdater(Nothing)
             run.Forms.Click("updateUI", "btnDownload")
             Assert.True(ProgramRun.WaitUntil(Function() run.Forms.Text("updateUI", "lblProgress") = "Download failed. Please try again."))
             AssertButtonsEnabled(run)
+
+            Using server As New UpdateServer("3.0.3", Text.Encoding.ASCII.GetBytes("no zip"))
+                run.Forms.Click("updateUI", "btnDownload")
+                Assert.True(ProgramRun.WaitUntil(Function() run.Forms.Text("updateUI", "lblProgress") = "Extraction failed. Please try again."))
+                AssertButtonsEnabled(run)
+            End Using
         End Using
     End Sub
 

@@ -118,6 +118,11 @@ Public Class updateUI
 
                 unziper.UnzipNow()
             Catch ex As Exception
+                lblProgress.Text = "Extraction failed. Please try again."
+                btnCancel.Visible = False
+                btnLater.Enabled = True
+                btnDownload.Enabled = True
+                btnSkip.Enabled = True
             End Try
         Else
             lblProgress.Text = "Download failed. Please try again."
