@@ -20,7 +20,7 @@ Public Class welcome
         lblVersion.Parent = PictureBox1
         lblStatus.Parent = PictureBox1
 
-        lblVersion.Text = Application.ProductVersion.ToString
+        lblVersion.Text = Application.ProductVersion
 
         INIManager.CheckINIValues()
         DownloadVersionString()
@@ -65,9 +65,8 @@ Public Class welcome
             logfile.TaskMessage(downloadMessage1 + e.Result + " elapsed time " + elapsedTime)
 
             If IO.File.Exists(IO.Path.Combine(Application.StartupPath, "Supdater.exe")) = False Then
-                Dim Supdater As Object = My.Resources.Supdater
                 Try
-                    IO.File.WriteAllBytes(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), Supdater)
+                    IO.File.WriteAllBytes(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), My.Resources.Supdater)
                     lblStatus.Text = "Extracting updater..."
                     Dim CU As New ClassUnzip(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), Application.StartupPath)
                     AddHandler CU.UnzipFinishd, AddressOf Unziped
@@ -85,9 +84,8 @@ Public Class welcome
 
                 If Update_Version < SupdaterLatestVersion Then
                     lblStatus.Text = "Updating Supdater.exe..."
-                    Dim Supdater As Object = My.Resources.Supdater
                     Try
-                        IO.File.WriteAllBytes(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), Supdater)
+                        IO.File.WriteAllBytes(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), My.Resources.Supdater)
                         Dim CU As New ClassUnzip(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), Application.StartupPath)
                         AddHandler CU.UnzipFinishd, AddressOf Unziped
                         CU.UnzipNow()
@@ -112,14 +110,8 @@ Public Class welcome
                 Return
             End If
             '-------------
-            Dim MajorInsInteger1 As Integer = Nothing
-            Dim MinorInsInteger1 As Integer = Nothing
-            Dim BuildInsInteger1 As Integer = Nothing
-            Dim vergleichIns1() As String = Split(inidatei.WertLesen("Information", "skipVersion", "", 1024), ".")
-            MajorInsInteger1 = CInt(vergleichIns1(0))
-            MinorInsInteger1 = CInt(vergleichIns1(1))
-            BuildInsInteger1 = CInt(vergleichIns1(2))
-            Dim skipVersion As New Version(MajorInsInteger1, MinorInsInteger1, BuildInsInteger1)
+            Dim skipVersionParts() As String = Split(inidatei.WertLesen("Information", "skipVersion", "", 1024), ".")
+            Dim skipVersion As New Version(CInt(skipVersionParts(0)), CInt(skipVersionParts(1)), CInt(skipVersionParts(2)))
 
             If Version < latestVersion Then
                 If latestVersion = skipVersion Then
