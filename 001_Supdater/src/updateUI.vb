@@ -6,7 +6,7 @@ Public Class updateUI
     Dim downloadURL As New Uri("http://downloads.example/Sownloader.zip")
     Private WithEvents Web As New WebClient
     Dim iniPath As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Sownloader/config.ini")
-    Dim inidatei As New inidatei 'Instanzierung
+    Dim inidatei As New INIDatei 'Instanzierung
 
     Private Sub DownloadSownloader()
         With Web

@@ -7,7 +7,7 @@ Namespace Sownloader
 ''' </summary>
 Public Class INIManager
     Private INIDatei           As New INIDatei
-    Private logfile            As New logfile
+    Private logfile            As New Logfile
     Private creationMessage1   As String = "Created directory: %appdata%\Sownloader"
     Private creationMessage2   As String = "Created directory: covers"
     Private creationMessage3   As String = "Created directory: %temp%\Sownloader"

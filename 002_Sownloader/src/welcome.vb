@@ -2,7 +2,7 @@ Namespace Sownloader
 Public Class welcome
 
     Dim inidatei As New INIDatei
-    Dim logfile As New logfile
+    Dim logfile As New Logfile
     Dim INIManager As New INIManager
     Dim currentversion_DownloadString_Client As New Net.WebClient
     Dim stopWatch As New Stopwatch
