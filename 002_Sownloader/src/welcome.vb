@@ -80,9 +80,9 @@ Public Class welcome
             Else
                 Dim filename As String = IO.Path.Combine(Application.StartupPath, "Supdater.exe")
                 Dim versionInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo(filename)
-                Dim Update_Version As New Version(versionInfo.ProductVersion)
+                Dim supdaterVersion As New Version(versionInfo.ProductVersion)
 
-                If Update_Version < SupdaterLatestVersion Then
+                If supdaterVersion < SupdaterLatestVersion Then
                     lblStatus.Text = "Updating Supdater.exe..."
                     Try
                         IO.File.WriteAllBytes(IO.Path.Combine(Application.StartupPath, "Supdater.zip"), My.Resources.Supdater)
