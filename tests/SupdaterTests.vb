@@ -3,7 +3,7 @@ Imports Supdater
 Imports Xunit
 
 ''' <summary>
-''' Supdater's jobs through Supdater.exe as a user starts it, then the rules of INIDatei and
+''' Supdater.exe as a user starts it and clicks through it, then the rules of INIDatei and
 ''' ClassUnzip that both programs rest on. config.ini lies in a fresh folder for each test.
 ''' </summary>
 Public Class SupdaterTests
